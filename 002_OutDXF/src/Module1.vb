@@ -46,6 +46,7 @@ Module Module1
         TabLayer(15) = ColoreLayer
         '-------Tipo di linea
         TabLayer(16) = "6"
+        TabLayer(17) = "Continuous"
         ' Only the first matching Case runs, so a name listed in two Cases takes the earlier one.
         Select Case NomeDelLayer
             Case "RILIEVO_SC", "RILIEVO_MI", "RILIEVO_SP"

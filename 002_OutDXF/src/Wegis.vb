@@ -297,6 +297,7 @@ Public Class Wegis
 
                             NomeDelLayer = CodEntita(7)
                             AggiungiLayer()
+                            NomeDelLayer = CodEntita(7)
 
                             AggiungiLinee()
                         End If

@@ -131,7 +131,9 @@ Public Class Form3
 
         ElseIf InStr(cx, "ELIMINA_LIBRETTO") > 0 Then
             MsgBox(cx)
-            dtl.deleteLibretto("arch2", "2024", "7")
+            Dim st
+            st = Split(cx, " ")
+            dtl.deleteLibretto("arch2", dtl.GetLibretto(CInt(Val(st(1)))).Rows(0).Item("dat"))
         Else
             MsgBox("Comando non previsto!")
         End If

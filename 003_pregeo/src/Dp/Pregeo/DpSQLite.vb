@@ -287,19 +287,18 @@ Public Class DpSqlite
                 IO.Directory.CreateDirectory(strpath)
                 ' Only the record whose IDLibretto equals NumeroLibretto is exported.
                 If NumeroLibretto = row("IDLibretto") Then
-                    ' Assigning a NULL column to the String throws. That ends the export and
-                    ' leaves the files already written in place.
-                    str = row("dat")
+                    ' A NULL column is written as an empty file.
+                    str = row("dat").ToString
                     My.Computer.FileSystem.WriteAllText(strpath & "ESPORTA_LIBRETTO.TXT", str, False, Encoding.ASCII)
-                    str = row("agg")
+                    str = row("agg").ToString
                     My.Computer.FileSystem.WriteAllText(strpath & "ESPORTA_PROPOSTA.TXT", str, False, Encoding.ASCII)
-                    str = row("sur")
+                    str = row("sur").ToString
                     My.Computer.FileSystem.WriteAllText(strpath & "ESPORTA_SUR.TXT", str, False, Encoding.ASCII)
-                    str = row("Diagnostici")
+                    str = row("Diagnostici").ToString
                     ' Diagnostici stores line breaks as "~".
                     str = Replace(str, "~", vbCrLf)
                     My.Computer.FileSystem.WriteAllText(strpath & "ESPORTA_ELABORAZIONE.TXT", str, False, Encoding.ASCII)
-                    str = row("NomeFileEstrattoEMP")
+                    str = row("NomeFileEstrattoEMP").ToString
                     My.Computer.FileSystem.WriteAllText(strpath & "ASSOCIA_ESTRATTO.TXT", str, False, Encoding.ASCII)
                     CombineLibretto(Val(NumeroLibretto))
 
@@ -371,7 +370,8 @@ Public Class DpSqlite
     Public Function GetLibLastId() As Integer
         Dim sql As String = "Select MAX(IDLibretto) FROM arch2"
         Dim dt As DataTable = GetDataTable(sql)
-        ' With a highest id of 41 this returns 42.
+        ' With a highest id of 41 this returns 42; an empty archive gives NULL, and so id 1.
+        If IsDBNull(dt.Rows(0).Item(0)) Then Return 1
         Return dt.Rows(0).Item(0) + 1
 
     End Function
