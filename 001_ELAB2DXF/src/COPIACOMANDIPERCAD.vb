@@ -66,7 +66,7 @@ Public Class COPIACOMANDIPERCAD
                     FSO = FSO & "_-LAYER _s CERCHI " & vbCrLf
 
                     FSO = FSO & "CECOLOR " & VBAR(7) & vbCrLf
-                    FSO = FSO & "_ARC" & vbCr
+                    FSO = FSO & "_ARC" & vbCrLf
 
                     Dim SStart, CStart, SMedium, CMedium, SEnd, CEnd As Double
 

@@ -15,8 +15,7 @@ Public Class PlanimetriePDF
             ' case.
             If IO.Path.GetExtension(UCase(FileNelloStorico)) = ".PDF" Then
                 Dim MyVar As String = UCase(FileNelloStorico)
-                Dim Parti = Split(MyVar, "\")
-                ListBox1.Items.Add(Parti(UBound(Parti)))
+                ListBox1.Items.Add(IO.Path.GetFileName(MyVar))
             End If
         Next
         ' When Logato is 10, every ToolStrip is disabled and only the lists stay usable.
