@@ -18,12 +18,15 @@ Public Module RoutineComuni
     ''' </summary>
     Public Sub ScattaUnaFoto()
         Dim Schermo As Rectangle = Screen.PrimaryScreen.Bounds
+        Dim Flusso As New IO.MemoryStream()
         Using Foto As New Bitmap(Schermo.Width, Schermo.Height)
             Using Grafica As Graphics = Graphics.FromImage(Foto)
                 Grafica.CopyFromScreen(Schermo.Location, Point.Empty, Schermo.Size)
             End Using
-            Clipboard.SetImage(Foto)
+            ' The clipboard takes the picture as PNG: under Mono it can't store a bitmap drawn in memory.
+            Foto.Save(Flusso, Imaging.ImageFormat.Png)
         End Using
+        Clipboard.SetImage(Image.FromStream(Flusso))
     End Sub
 
     ''' <summary>
