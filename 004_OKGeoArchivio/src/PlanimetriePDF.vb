@@ -115,7 +115,7 @@ Public Class PlanimetriePDF
         If Dir(CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\TEMP\*.*") <> "" Then Kill(CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\TEMP\*.*")
         FileRemoto = CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\temp"
         FileCopy(CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\" & ListBox1.Items(ListBox1.SelectedIndex), FileRemoto & "\" & ListBox1.Items(ListBox1.SelectedIndex))
-        Process.Start(Application.StartupPath & "\Planimetrie2dxf.exe", FileRemoto & "\" & ListBox1.Items(ListBox1.SelectedIndex))
+        Process.Start(Application.StartupPath & "\Planimetrie2dxf.exe", $"""{FileRemoto}\{ListBox1.Items(ListBox1.SelectedIndex)}""")
     End Sub
 
     Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles ToolStripButton5.Click
