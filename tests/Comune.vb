@@ -38,7 +38,11 @@ Public Module Comune
     ''' Whether the answer was given within ten seconds; an answer still waiting is called off.
     ''' </summary>
     Public Function Risposto(Risposta As Process) As Boolean
-        If Risposta.WaitForExit(10000) Then Return Risposta.ExitCode = 0
+        If Risposta.WaitForExit(10000) Then
+            ' Gives the answered window time to go, before a next answer looks for the next window.
+            Threading.Thread.Sleep(500)
+            Return Risposta.ExitCode = 0
+        End If
         Risposta.Kill()
         Return False
     End Function
