@@ -48,16 +48,17 @@ Public Module Comune
     End Function
 
     ''' <summary>
-    ''' Starts a program built beside the tests, from the folder Cartella, with its HOME there too.
+    ''' Runs a program built beside the tests from the folder Cartella, with its HOME there too, answers
+    ''' each of its message boxes with its keys in turn, and waits for its end.
     ''' </summary>
-    Public Function Avvia(Programma As String, Argomenti As String, Cartella As String) As Process
+    Public Sub Esegui(Programma As String, Argomenti As String, Cartella As String, ParamArray Risposte As String())
         Dim Avvio As New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, Programma), Argomenti) With {.UseShellExecute = False, .WorkingDirectory = Cartella}
         Avvio.EnvironmentVariables("HOME") = Cartella
         Avvio.EnvironmentVariables("MONO_IOMAP") = "all"
-        Return Process.Start(Avvio)
-    End Function
-
-    Public Sub Attendi(Processo As Process)
+        Dim Processo = Process.Start(Avvio)
+        For Each Tasti In Risposte
+            Assert.True(Risposto(Rispondi(Path.GetFileNameWithoutExtension(Programma), Tasti)))
+        Next
         Assert.True(Processo.WaitForExit(60000), "the program did not end")
     End Sub
 

@@ -19,11 +19,7 @@ Public Class OutDxfTest
         End Using
         If Emp IsNot Nothing Then File.WriteAllText(Cartella & "/MAPPA.EMP", Emp)
         If Dxc IsNot Nothing Then File.WriteAllText(Cartella & "/MAPPA.DXC", Dxc)
-        Dim Programma = Avvia("OutDXF.exe", Argomento, Cartella)
-        For Each Tasti In Risposte
-            Assert.True(Risposto(Rispondi("OutDXF", Tasti)))
-        Next
-        Attendi(Programma)
+        Esegui("OutDXF.exe", Argomento, Cartella, Risposte)
     End Sub
 
     ''' <summary>

@@ -34,11 +34,7 @@ Public Class PregeoTest
     End Sub
 
     Private Sub Pregeo(Comando As String, ParamArray Risposte As String())
-        Dim Programma = Avvia("pregeo.exe", Comando, Cartella)
-        For Each Tasti In Risposte
-            Assert.True(Risposto(Rispondi("pregeo", Tasti)))
-        Next
-        Attendi(Programma)
+        Esegui("pregeo.exe", Comando, Cartella, Risposte)
     End Sub
 
     <Fact>
