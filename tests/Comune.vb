@@ -63,7 +63,7 @@ Public Module Comune
     End Sub
 
     ''' <summary>
-    ''' The toolbar button or the list of a dialog, by its designer name.
+    ''' A dialog's toolbar button, by its designer name.
     ''' </summary>
     Public Function Pulsante(Finestra As Form, Nome As String) As ToolStripItem
         For Each Barra In Finestra.Controls.OfType(Of ToolStrip)()
@@ -72,6 +72,9 @@ Public Module Comune
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' The items of a dialog's list, by its designer name.
+    ''' </summary>
     Public Function Elenco(Finestra As Form, Nome As String) As String()
         Return CType(Finestra.Controls(Nome), ListBox).Items.Cast(Of Object).Select(Function(Voce) Voce.ToString()).ToArray()
     End Function
