@@ -20,7 +20,7 @@ Public Module Comune
         Dim OKGeo As String = Path.Combine(NuovaCartella(), "OK_Geo")
         Directory.CreateDirectory(OKGeo & "/Temp")
         Directory.CreateDirectory(OKGeo & "/ARCHIVI/PlanimetriePDF/TEMP")
-        For Each Collegamento In {"Temp TEMP", "Temp temp", "TEMP ARCHIVI/PlanimetriePDF/temp"}
+        For Each Collegamento In {"Temp TEMP", "Temp temp", "TEMP ARCHIVI/PlanimetriePDF/temp", "DALISTA.TXT Temp/DALista.TXT"}
             Process.Start(New ProcessStartInfo("ln", "-s " & Collegamento) With {.UseShellExecute = False, .WorkingDirectory = OKGeo}).WaitForExit()
         Next
         CartellaOK_Geo = OKGeo

@@ -8,7 +8,9 @@ Public Class Elab2DxfTest
     <Fact>
     Public Sub IncollaDaListatoSalvato()
         Dim OKGeo As String = NuovoOKGeo()
-        File.WriteAllText(OKGeo & "/Temp/DALISTA.TXT", Listato)
+        Clipboard.SetText(Listato)
+        Call New INCOLLADAGSTARCAD().Show()
+        File.Delete(OKGeo & "/Temp/Lista.TXT")
         Clipboard.Clear()
         Call New INCOLLADAGSTARCAD().Show()
         Assert.Equal("LINEA|10,20,0,30,40,0|MURI", File.ReadAllText(OKGeo & "/Temp/Lista.TXT"))
