@@ -9,10 +9,14 @@ Public Class Elab2DxfTest
     Public Sub IncollaDaListatoSalvato()
         Dim OKGeo As String = NuovoOKGeo()
         Clipboard.SetText(Listato)
-        Call New INCOLLADAGSTARCAD().Show()
+        Dim Prima As New INCOLLADAGSTARCAD()
+        Prima.Show()
+        Prima.Close()
         File.Delete(OKGeo & "/Temp/Lista.TXT")
         Clipboard.Clear()
-        Call New INCOLLADAGSTARCAD().Show()
+        Dim Seconda As New INCOLLADAGSTARCAD()
+        Seconda.Show()
+        Seconda.Close()
         Assert.Equal("LINEA|10,20,0,30,40,0|MURI", File.ReadAllText(OKGeo & "/Temp/Lista.TXT"))
     End Sub
 
@@ -21,15 +25,22 @@ Public Class Elab2DxfTest
         Dim OKGeo As String = NuovoOKGeo()
         File.WriteAllText(OKGeo & "/Temp/DALISTA.TXT", "PUNTO" & vbCrLf & "Point: X=9  Y=9  Z=9")
         Clipboard.SetText(Listato & "Premere INVIO per continuare:" & vbCrLf & Listato & String.Join(vbCrLf,
+            "LWPOLYLINE", "Layer: CONFINI", "Punto: X=5  Y=6  Z=0",
             "PUNTO", "Layer: 0", "Point: X=5  Y=6  Z=0",
             "LWPOLYLINE", "Layer: LOTTI", "Punto: X=1  Y=2  Z=0", "Punto: X=3  Y=4  Z=0", "Chiusa",
             "TESTO", "Layer: NOMI", "Punto iniziale: X=7  Y=8  Z=0", "Altezza: 2.5", "Contenuti: P1", "Angolo di rotazione: 0",
             "CERCHIO", "Layer: CERCHI", "Punto centrale: X=50  Y=60  Z=0", "Raggio: 5",
-            "ARCO", "Layer: CERCHI", "Punto centrale: X=70  Y=80  Z=0", "Raggio: 3", "Angolo di inizio: 10", "Angolo di fine: 90"))
-        Call New INCOLLADAGSTARCAD().Show()
-        Assert.Equal({"ARCO|70,80,0|3|10|90|CERCHI", "CERCHIO|50,60,0|5|CERCHI", "LINEA|10,20,0,30,40,0|MURI",
-                      "LWPOLYLINE|1,2,0|3,4,0|LOTTI", "PUNTO|5,6,0|0", "TESTO|7,8,0|2.5|P1|0|NOMI"},
-                     File.ReadAllLines(OKGeo & "/Temp/Lista.TXT"))
+            "ARCO", "Layer: CERCHI", "Punto centrale: X=70  Y=80  Z=0", "Raggio: 3", "Angolo di inizio: 10", "Angolo di fine: 90",
+            "LWPOLYLINE", "Layer: LOTTI", "Punto: X=9  Y=9  Z=0"))
+        Dim Finestra As New INCOLLADAGSTARCAD()
+        Finestra.Show()
+        Dim Attese = {"ARCO|70,80,0|3|10|90|CERCHI", "CERCHIO|50,60,0|5|CERCHI", "LINEA|10,20,0,30,40,0|MURI", "LWPOLYLINE|1,2,0|3,4,0|LOTTI",
+                      "LWPOLYLINE|5,6,0|CONFINI", "LWPOLYLINE|9,9,0|LOTTI", "PUNTO|5,6,0|0", "TESTO|7,8,0|2.5|P1|0|NOMI"}
+        Assert.Equal(Attese, File.ReadAllLines(OKGeo & "/Temp/Lista.TXT"))
+        ' The dialog stays open on the rows it made.
+        Assert.False(Finestra.IsDisposed)
+        Assert.Equal(Attese, Elenco(Finestra, "ListBox2"))
+        Finestra.Close()
         Dim Righe = File.ReadAllLines(OKGeo & "/Temp/DALista.TXT")
         Assert.Equal("LINEA", Righe(0))
         Assert.DoesNotContain("Premere INVIO per continuare:", Righe)

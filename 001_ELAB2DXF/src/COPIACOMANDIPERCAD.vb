@@ -29,7 +29,7 @@ Public Class COPIACOMANDIPERCAD
 
         System.Windows.Forms.Clipboard.Clear()
         FSO = "ANGBASE 0" & vbCrLf & "ANGDIR 0" & vbCrLf
-        FSO = "_-LAYER _m SIMBOLI _c 2 SIMBOLI " & vbCrLf & _
+        FSO = FSO & "_-LAYER _m SIMBOLI _c 2 SIMBOLI " & vbCrLf & _
             "_-LAYER _m NOMI _c 1 NOMI " & vbCrLf & _
             "_-LAYER _m CERCHI _c 4 CERCHI " & vbCrLf & _
             "_-LAYER _m LINEE _c 3 LINEE " & vbCrLf & _

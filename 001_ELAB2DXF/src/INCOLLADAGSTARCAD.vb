@@ -53,6 +53,11 @@ Public Class INCOLLADAGSTARCAD
             ' match "Punto:".
             Riga = Replace(Riga, "Point:", "Punto:")
             If Riga = "LINEA" Or Riga = "PUNTO" Or Riga = "CERCHIO" Or Riga = "ARCO" Or Riga = "TESTO" Or Riga = "LWPOLYLINE" Then
+                ' A header right after a polyline's last vertex ends that polyline first.
+                If wCod = "LWPOLYLINE" And wChiave <> "" Then
+                    Me.ListBox2.Items.Add(wCod & wChiave & "|" & wLayer)
+                    wChiave = ""
+                End If
                 wCod = Riga
             End If
             ' Mid from 7 skips the six characters of "Layer:" when the line starts with it, e.g.
@@ -105,7 +110,7 @@ Public Class INCOLLADAGSTARCAD
                         Riga = Replace(Riga, "Y=", "")
                         Riga = Replace(Riga, "Z=", "")
                         ' Each vertex adds "|x,y,z". The first non-vertex line after at least one
-                        ' vertex ends the polyline.
+                        ' vertex ends the polyline, and so does a header or the end of the listing.
                         wChiave = wChiave & "|" & Replace(Trim(Riga), " ", ",")
                     Else
                         If wChiave <> "" Then
@@ -186,6 +191,8 @@ Public Class INCOLLADAGSTARCAD
                     End If
             End Select
         Next
+        ' A listing that ends on a polyline's last vertex has no later line to end it.
+        If wCod = "LWPOLYLINE" And wChiave <> "" Then Me.ListBox2.Items.Add(wCod & wChiave & "|" & wLayer)
         ' ListBox2 is sorted, so identical rows are adjacent. The backward walk down to index 1
         ' compares each row with the one above it.
         For I As Integer = Me.ListBox2.Items.Count - 1 To 1 Step -1
@@ -198,8 +205,7 @@ Public Class INCOLLADAGSTARCAD
         My.Computer.FileSystem.WriteAllText(CartellaOK_Geo & "\temp\Lista.TXT", Riga, False, System.Text.Encoding.ASCII)
         Riga = String.Join(vbCrLf, Me.ListBox1.Items.Cast(Of Object)().Select(Function(x) x.ToString()))
         ' This is the same file read when the clipboard is empty, so a later run without clipboard
-        ' text re-parses this listing.
-        My.Computer.FileSystem.WriteAllText(CartellaOK_Geo & "\temp\DALista.TXT", Riga, False, System.Text.Encoding.ASCII)
-        Me.Dispose()
+        ' text re-parses this listing; UTF-8 keeps its accented letters for that read.
+        My.Computer.FileSystem.WriteAllText(CartellaOK_Geo & "\temp\DALista.TXT", Riga, False, System.Text.Encoding.UTF8)
     End Sub
 End Class
