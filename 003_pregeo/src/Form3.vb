@@ -176,6 +176,6 @@ Public Class Form3
     End Sub
 
     Private Sub EliminalibrettoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EliminalibrettoToolStripMenuItem.Click
-        dtl.deleteLibretto("arch2", "2024", "7")
+        dtl.deleteLibretto("arch2", dtl.GetLibretto(GridLibPregeo1.IDLibretto).Rows(0).Item("dat"))
     End Sub
 End Class

@@ -44,6 +44,7 @@ Public Class DpSqlite
             Catch
                 ' A failed query returns Nothing instead of a table, so callers that index Rows
                 ' then throw.
+                cn.Close()
                 Return Nothing
             End Try
             Dim cb As New SQLiteCommandBuilder(da)
@@ -66,8 +67,11 @@ Public Class DpSqlite
         cn.Open()
         Dim cmd As New SQLiteCommand(cn)
         cmd.CommandText = sql
-        result = cmd.ExecuteNonQuery
-        cn.Close()
+        Try
+            result = cmd.ExecuteNonQuery
+        Finally
+            cn.Close()
+        End Try
         Return result
     End Function
 
@@ -76,8 +80,12 @@ Public Class DpSqlite
         cn.Open()
         Dim cmd As New SQLiteCommand(cn)
         cmd.CommandText = sql
-        Dim value As Object = cmd.ExecuteScalar
-        cn.Close()
+        Dim value As Object
+        Try
+            value = cmd.ExecuteScalar
+        Finally
+            cn.Close()
+        End Try
         ' A NULL result also gives "", because DBNull.ToString returns an empty string.
         If Not (value Is Nothing) Then
             Return value.ToString
@@ -119,6 +127,7 @@ Public Class DpSqlite
             MessageBox.Show(ex.Message)
             returnCode = False
         End Try
+        cn.Close()
         Return returnCode
 
     End Function
@@ -408,8 +417,8 @@ Public Class DpSqlite
             dizionario.Add("NomeFileEstrattoPNG", pdf)
             dizionario.Add("EstrattoAssociato", "1")
             ' Insert reports its own failure with a message box and returns False without
-            ' throwing, so this function still returns True in that case.
-            Insert("arch2", dizionario)
+            ' throwing; this function then returns False too.
+            If Not Insert("arch2", dizionario) Then Return False
 
         Catch
             Return False
@@ -457,8 +466,8 @@ Public Class DpSqlite
             If TieniProposta Then
                 ' The old snapshot in tmp is deleted before copying, so tmp holds one row set per
                 ' record instead of piling up copies.
-                deleteLibretto("tmp", Libretto)
-                CopiaLibretto(Libretto)
+                deleteLibretto("tmp", Libretto, Natura)
+                CopiaLibretto(Libretto, Natura)
             End If
 
             Dim dizionario As New Dictionary(Of String, String)
@@ -467,7 +476,7 @@ Public Class DpSqlite
             dizionario.Add("Stato", "I")
             dizionario.Add("Natura", UCase(Natura))
             dizionario.Add("dat", Libretto.Replace(vbLf, vbCrLf))
-            Dim where As String = "Anno=" + NumeroSql(getAnno(Libretto)) + " AND Protocollo=" + NumeroSql(getProtocollo(Libretto)) + " And Natura ='" + Replace(Natura, "'", "''") + "'"
+            Dim where As String = "Anno=" + NumeroSql(getAnno(Libretto)) + " AND Protocollo=" + NumeroSql(getProtocollo(Libretto)) + " And Natura ='" + Replace(UCase(Natura), "'", "''") + "'"
             Return Update("arch2", dizionario, where)
 
         Catch ex As Exception
