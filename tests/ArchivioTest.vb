@@ -46,6 +46,18 @@ Public Class ArchivioTest
     End Sub
 
     <Fact>
+    Public Sub SenzaSceltaIPulsantiNonFannoNullaEUnPdfIlleggibileNonHaDati()
+        Dim Finestra = Apri("PLAN.PDF")
+        For Each Nome In {"ToolStripButton2", "ToolStripButton3", "ToolStripButton5", "ToolStripButton6"}
+            Pulsante(Finestra, Nome).PerformClick()
+        Next
+        File.WriteAllText(CartellaOK_Geo & "/ARCHIVI/PlanimetriePDF/PLAN.PDF", "non un pdf")
+        CType(Finestra.Controls("ListBox1"), ListBox).SelectedIndex = 0
+        Assert.Empty(Elenco(Finestra, "ListBox3"))
+        Finestra.Close()
+    End Sub
+
+    <Fact>
     Public Sub Planimetrie2DxfParteSullaCopiaInTemp()
         Dim Registro As String = NuovaCartella()
         Environment.SetEnvironmentVariable("TMPDIR", Registro)

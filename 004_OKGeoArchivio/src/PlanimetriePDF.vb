@@ -55,7 +55,10 @@ Public Class PlanimetriePDF
 
         ' Chiudere il processo
         processInfo.Close()
-        Dim Testo As String = My.Computer.FileSystem.ReadAllText(FileLocale)
+        ' A PDF that the converter can't read, such as a protected one, leaves no text and so empty
+        ' lists.
+        Dim Testo As String = ""
+        If Dir(FileLocale) <> "" Then Testo = My.Computer.FileSystem.ReadAllText(FileLocale)
         ' A single pass only halves runs of blank lines, so three CRLFs become two.
         Testo = Replace(Testo, vbCrLf & vbCrLf, vbCrLf)
         Dim MioVet = Split(Testo, vbCrLf)
@@ -102,11 +105,14 @@ Public Class PlanimetriePDF
     End Sub
 
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
+        ' With no plan chosen in the list there is nothing to act on.
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
         FileRemoto = CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\" & ListBox1.Items(ListBox1.SelectedIndex)
         Process.Start(FileRemoto)
     End Sub
 
     Private Sub ToolStripButton3_Click_1(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
         ' All target folders are emptied so the converter sees only the copied plan.
         If Dir("c:\docs\*.*") <> "" Then Kill("c:\docs\*.*")
         If Dir(CartellaOK_Geo & "\temp\*.*") <> "" Then Kill(CartellaOK_Geo & "\temp\*.*")
@@ -119,6 +125,7 @@ Public Class PlanimetriePDF
     End Sub
 
     Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles ToolStripButton5.Click
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
         Dim Ritardo As Integer = 3
         My.Computer.Clipboard.Clear()
         FileRemoto = CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\" & ListBox1.Items(ListBox1.SelectedIndex)
@@ -140,6 +147,7 @@ Public Class PlanimetriePDF
     End Sub
 
     Private Sub ToolStripButton6_Click(sender As Object, e As EventArgs) Handles ToolStripButton6.Click
+        If ListBox1.SelectedIndex < 0 Then Exit Sub
 
         Dim IndicePunto As Integer
         Dim RC1 As String
