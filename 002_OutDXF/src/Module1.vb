@@ -250,7 +250,7 @@ Module Module1
         ColoreLayer = "3"
         BloccatoSiNo = "0"
         AggiungiLayer()
-        NomeParticella = "VP"
+        NomeDelLayer = "VP"
         ColoreLayer = "6"
         BloccatoSiNo = "0"
         AggiungiLayer()
@@ -275,7 +275,7 @@ Module Module1
     Public PartX, PartY, PartZ As Double, PartD As String, NomeDelLayer As String
     Public LayerAggiuntivi As String
     Sub AggiungiNumeriPunti()
-        If NomeParticella = "POLIGINI" Then Exit Sub
+        If NomeParticella = "POLIGONI" Then Exit Sub
         IncrementaCodice5()
         NomePart(0) = "0"
         NomePart(1) = "TEXT"

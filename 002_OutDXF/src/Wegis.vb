@@ -340,7 +340,7 @@ Public Class Wegis
 
                 ' Vertices are matched by name and the first match wins; names with no point are
                 ' skipped, so the polygon can have fewer vertices than listed.
-                For JJ8 = 0 To Elor8
+                For JJ8 = 0 To Elor8 - 1
                     If ElencoNome(JJ8) = Linea2 Then
                         Module1.ElencoNome(NumeroElenco) = ElencoNome(JJ8)
                         Module1.ElencoX(NumeroElenco) = ElencoX(JJ8)
@@ -410,7 +410,8 @@ Public Class Wegis
             ' gives (1,0).
             PartX = (PartX / NumeroElenco) - 1
             PartY = (PartY / NumeroElenco) - 1
-            AggiungiNomeParticella()
+            ' A polygon none of whose vertices was found has no place for its name.
+            If NumeroElenco > 0 Then AggiungiNomeParticella()
         Next k
         Label7.Text = Label7.Text & "."
         Me.Refresh()
