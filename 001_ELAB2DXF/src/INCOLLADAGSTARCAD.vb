@@ -18,8 +18,8 @@ Public Class INCOLLADAGSTARCAD
         Dim wCod As String
         Dim wChiave As String
         Dim wLayer As String
-        Dim sWorkTitolo As String = GetSetting("OK_GeoMappa", "Configura", "Colore", "Beige")
-        Me.BackColor = Color.FromName(sWorkTitolo)
+        Dim NomeColore As String = GetSetting("OK_GeoMappa", "Configura", "Colore", "Beige")
+        Me.BackColor = Color.FromName(NomeColore)
         ' Clipboard text takes precedence; the saved listing is read only when the clipboard holds
         ' no text.
         If Clipboard.ContainsText() = False Then
@@ -34,10 +34,10 @@ Public Class INCOLLADAGSTARCAD
             Riga = Clipboard.GetText()
         End If
         Riga = Trim(Riga)
-        Dim sWork = Split(Riga, vbCrLf)
+        Dim Righe = Split(Riga, vbCrLf)
         Me.ListBox1.Items.Clear()
         Me.ListBox2.Items.Clear()
-        Me.ListBox1.Items.AddRange(sWork)
+        Me.ListBox1.Items.AddRange(Righe)
         ' Runs backwards so that RemoveAt does not shift lines that are still to be checked.
         For i As Integer = Me.ListBox1.Items.Count - 1 To 0 Step -1
             Riga = Trim(Me.ListBox1.Items(i))
@@ -102,7 +102,6 @@ Public Class INCOLLADAGSTARCAD
                         wCod = ""
                     End If
                 Case "LWPOLYLINE"
-                    Replace(Riga, "Point:", "Punto:")
                     If InStr(Riga, "Punto:") > 0 Then
                         Riga = Replace(Riga, "Punto:", "")
                         Riga = Replace(Riga, "  ", " ")
