@@ -11,7 +11,7 @@ Public Class Wegis
         ' program.
         Dim RigaDiComando As String = UCase(Command()) ' prende il percorso immagine inserito
         RigaDiComando = Replace(RigaDiComando, Chr(34), "") 'toglie le virgolette
-        TextBox1.Text = UCase(RigaDiComando)
+        TextBox1.Text = RigaDiComando
         If Trim(RigaDiComando) = "" Then
             MsgBox("Riga di comando!")
             End
@@ -20,8 +20,8 @@ Public Class Wegis
     End Sub
 
     Public Sub GeneraDXF()
-        Dim Elor, k, JJ8, quanti, Elor8 As Long
-        Dim VAR5 As Integer
+        Dim Elor, k, JJ8, quanti, NumeroPunti As Long
+        Dim EstremiTrovati As Integer
         Dim NomeFile As String
         Dim Minx, Miny, MaxX, MaxY As Double
         Dim ElencoComanda As List(Of String) = New List(Of String)
@@ -30,7 +30,7 @@ Public Class Wegis
         Dim Linea1 As String
         Dim Linea2 As String
         Dim NomeFileS As String
-        Dim TempLey As String
+        Dim LayerPoligono As String
         Dim Dimens As Object
         Dim A1, B1, B2, Xmod, Ymod, ELRif As Double
         Dim Elements As Object
@@ -73,13 +73,13 @@ Public Class Wegis
         Label7.Text = Label7.Text & "."
         Me.Refresh()
 
-        Dim VarTemp1 As Integer
-        ' VarTemp1 = 1 switches to PLANIMETRIA mode: canonical layers are skipped, polygon layers
+        Dim Planimetria As Integer
+        ' Planimetria = 1 switches to PLANIMETRIA mode: canonical layers are skipped, polygon layers
         ' become DOCFA_POLIGONI, point names and symbols are not written, and ESTRATTO in the
         ' templates is renamed.
-        If InStr(Dimens(0), "PLANIMETRIA") > 0 Then VarTemp1 = 1 ' è stata acquisita una PLANIMETRIA al preprocess
+        If InStr(Dimens(0), "PLANIMETRIA") > 0 Then Planimetria = 1 ' è stata acquisita una PLANIMETRIA al preprocess
         TuttiILayer = ""
-        If VarTemp1 = 0 Then LayerCanonici() ' inserisce il Layer canonico
+        If Planimetria = 0 Then LayerCanonici() ' inserisce il Layer canonico
 
         ' When the file ends with CRLF, UBound-1 is the last real line, where INQUADRAMENTO is
         ' expected; fields 2, 3 and 4 are north, east and scale in units per pixel.
@@ -92,7 +92,7 @@ Public Class Wegis
         Else
             Label1.Text = "0"
             Label2.Text = "0"
-            TempScalaDXF = "1"
+            TempScalaDXF = 1
             MsgBox("INQUADRAMENTO ASSENTE" & vbCrLf &
                            "E' stato creato un inquadramento sull'origine degli assi.")
         End If
@@ -117,29 +117,29 @@ Public Class Wegis
                     ' Padding with "|||" guarantees fields up to index 3 even for a bare "8" line.
                     Elements = Split(Linea2 & "|||", "|")
 
-                    ElencoNome(Elor8) = Elements(1)
+                    ElencoNome(NumeroPunti) = Elements(1)
                     ' Point records store Y in field 2 and X in field 3.
-                    ElencoX(Elor8) = Val(Elements(3))
-                    ElencoY(Elor8) = Val(Elements(2))
+                    ElencoX(NumeroPunti) = Val(Elements(3))
+                    ElencoY(NumeroPunti) = Val(Elements(2))
 
 
                     ' NO PERIM TAGLIATE (se contengono  %)
                     '##########################################
-                    If InStr(ElencoNome(Elor8), "%") <> 0 Then
-                        ElencoTipoD(Elor8) = "ESTRATTO_NP"
+                    If InStr(ElencoNome(NumeroPunti), "%") <> 0 Then
+                        ElencoTipoD(NumeroPunti) = "ESTRATTO_NP"
                     Else
-                        If InStr(ElencoNome(Elor8), "PF") = 1 Then
-                            ElencoTipoD(Elor8) = "ESTRATTO_PF"
-                            ElencoNomeD(Elor8) = Elements(5) '<NOMCOPERP>
+                        If InStr(ElencoNome(NumeroPunti), "PF") = 1 Then
+                            ElencoTipoD(NumeroPunti) = "ESTRATTO_PF"
+                            ElencoNomeD(NumeroPunti) = Elements(5) '<NOMCOPERP>
                         Else
-                            If InStr(ElencoNome(Elor8), "L") <> 0 Then
-                                ElencoTipoD(Elor8) = "ESTRATTO_L"
+                            If InStr(ElencoNome(NumeroPunti), "L") <> 0 Then
+                                ElencoTipoD(NumeroPunti) = "ESTRATTO_L"
                             Else
-                                ElencoTipoD(Elor8) = "ESTRATTO"
+                                ElencoTipoD(NumeroPunti) = "ESTRATTO"
                             End If
                         End If
                     End If
-                    Elor8 = Elor8 + 1
+                    NumeroPunti = NumeroPunti + 1
                     '##########################################
 
                 Else
@@ -206,7 +206,7 @@ Public Class Wegis
                 If Trim(NomeParticella) <> "" Then
                     ' per DXF da POLIGONI
                     '--------------------
-                    If VarTemp1 = 1 Then
+                    If Planimetria = 1 Then
                         NomeParticella = "POLIGONI"
                         NomeDelLayer = NomeParticella
                     Else
@@ -226,9 +226,9 @@ Public Class Wegis
         '+++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
         Dim NomeFileLay As String = TextBox1.Text
         ' The part after the last dot becomes DXC.
-        Dim PiuImmagine = Split(NomeFileLay, ".")
-        PiuImmagine(UBound(PiuImmagine)) = "DXC"
-        NomeFileLay = Join(PiuImmagine, ".")
+        Dim PartiNome = Split(NomeFileLay, ".")
+        PartiNome(UBound(PartiNome)) = "DXC"
+        NomeFileLay = Join(PartiNome, ".")
 
         If File.Exists(NomeFileLay) Then
             Dim LineeLay As String
@@ -340,7 +340,7 @@ Public Class Wegis
 
                 ' Vertices are matched by name and the first match wins; names with no point are
                 ' skipped, so the polygon can have fewer vertices than listed.
-                For JJ8 = 0 To Elor8 - 1
+                For JJ8 = 0 To NumeroPunti - 1
                     If ElencoNome(JJ8) = Linea2 Then
                         Module1.ElencoNome(NumeroElenco) = ElencoNome(JJ8)
                         Module1.ElencoX(NumeroElenco) = ElencoX(JJ8)
@@ -370,15 +370,15 @@ Public Class Wegis
                 BloccatoSiNo = "4"
             End If
 
-            If VarTemp1 = 1 Then
+            If Planimetria = 1 Then
                 NomeDelLayer = "DOCFA_POLIGONI"
-                TempLey = NomeDelLayer
+                LayerPoligono = NomeDelLayer
             Else
-                TempLey = NomeDelLayer
+                LayerPoligono = NomeDelLayer
             End If
 
             AggiungiLayer()
-            NomeDelLayer = TempLey
+            NomeDelLayer = LayerPoligono
 
             Label7.Text = Label7.Text & "."
             Me.Refresh()
@@ -426,9 +426,9 @@ Public Class Wegis
         Me.Refresh()
 
         '###################################################
-        If VarTemp1 = 0 Then ' non importa Nome PT ed elevazione
+        If Planimetria = 0 Then ' non importa Nome PT ed elevazione
 
-            For k = 0 To Elor8 - 1
+            For k = 0 To NumeroPunti - 1
                 PartX = ElencoX(k)
                 PartY = ElencoY(k)
                 NomeParticella = ElencoNome(k) ' per aggiungere nomi punti
@@ -441,7 +441,7 @@ Public Class Wegis
             '##################################################################
             ' Se "DD = .......", aggiunge nome sotto al Vertice:
             '##################################################################
-            For k = 0 To Elor8 - 1
+            For k = 0 To NumeroPunti - 1
                 PartX = ElencoX(k)
                 ' DD names sit 2 units below the vertex.
                 PartY = ElencoY(k) - 2
@@ -453,7 +453,7 @@ Public Class Wegis
                 End If
             Next
             '##################################################################
-            For k = 0 To Elor8 - 1
+            For k = 0 To NumeroPunti - 1
                 PartX = ElencoX(k)
                 PartY = ElencoY(k)
                 PartD = ElencoNomeD(k)
@@ -479,33 +479,34 @@ Public Class Wegis
         Me.Refresh()
 
         NumeroElenco = 0
-        VAR5 = 0
+        EstremiTrovati = 0
         For k = 0 To Misurate.Items.Count - 1
             NumeroElenco = 0
             NomeFileS = Misurate.Items(k)
 
             ' The pair was built as "first second", so a name holding a space would split wrongly.
             Dimens = Split(NomeFileS, " ")
-            For JJ8 = 0 To Elor8 - 1
+            For JJ8 = 0 To NumeroPunti - 1
                 If ElencoNome(JJ8) = Dimens(0) Then
 
                     PartX = ElencoX(JJ8)
                     PartY = ElencoY(JJ8)
-                    VAR5 = 1
+                    EstremiTrovati = 1
                     Exit For
                 End If
             Next
 
-            For JJ8 = 0 To Elor8 - 1
+            For JJ8 = 0 To NumeroPunti - 1
                 If ElencoNome(JJ8) = Dimens(1) Then
                     Partx2 = ElencoX(JJ8)
                     Party2 = ElencoY(JJ8)
-                    VAR5 = VAR5 + 1
+                    EstremiTrovati = EstremiTrovati + 1
                     Exit For
                 End If
             Next
-            ' VAR5 reaches 2 only when both endpoint names were found; otherwise nothing is drawn.
-            If VAR5 = 2 Then
+            ' EstremiTrovati reaches 2 only when both endpoint names were found; otherwise nothing is
+            ' drawn.
+            If EstremiTrovati = 2 Then
                 'temporaneamente lo fa solo quando il segmento è contraddistinto da un nome:
 
                 If InStr(NomeFileS, "=") > 0 Then
@@ -521,7 +522,7 @@ Public Class Wegis
 
             End If
 
-            VAR5 = 0
+            EstremiTrovati = 0
         Next
 
         Label7.Text = Label7.Text & "."
@@ -530,7 +531,7 @@ Public Class Wegis
         ' Output order: template 1, added layers, template 2, "+" polygon coordinates, other
         ' coordinates, template 3.
         Linea1 = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\OK_GeoMappa1.DXF")
-        If VarTemp1 = 1 Then Linea1 = Replace(Linea1, "ESTRATTO", "PLANIMETRIA")
+        If Planimetria = 1 Then Linea1 = Replace(Linea1, "ESTRATTO", "PLANIMETRIA")
         Dimens = Split(Linea1, vbCrLf)
 
         For k = 0 To UBound(Dimens) - 1
@@ -547,7 +548,7 @@ Public Class Wegis
         Label7.Text = Label7.Text & "."
         Me.Refresh()
         Linea1 = My.Computer.FileSystem.ReadAllText(Application.StartupPath & "\OK_GeoMappa2.DXF")
-        If VarTemp1 = 1 Then Linea1 = Replace(Linea1, "ESTRATTO", "PLANIMETRIA")
+        If Planimetria = 1 Then Linea1 = Replace(Linea1, "ESTRATTO", "PLANIMETRIA")
         Dimens = Split(Linea1, vbCrLf)
 
         For k = 0 To UBound(Dimens) - 1
