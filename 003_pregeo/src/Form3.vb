@@ -14,7 +14,7 @@ Public Class Form3
         Try
 
             Dim pi As New ProcessStartInfo
-            Dim proc As New Process
+            Dim proc As Process
             With pi
                 .UseShellExecute = True
                 .FileName = "C:\PREGEO\EXE\Elab.exe"
@@ -31,11 +31,6 @@ Public Class Form3
         Catch
 
         End Try
-        Try
-
-        Catch ex As Exception
-
-        End Try
     End Sub
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs)
         Dim dt As DataTable
@@ -48,13 +43,7 @@ Public Class Form3
             dt.Rows(0).Item("Anno") = getAnno()
             dt.Rows(0).Item("Natura") = "S"
             dtl.updateLibretto(dt, GridLibPregeo1.IDLibretto)
-        Else
         End If
-        Try
-
-        Catch ex As Exception
-
-        End Try
     End Sub
     Private Shared Function letteraleSql(valore As String) As String
         ' Trims the value and doubles embedded quotes to form a SQL string literal, e.g. O'Neil
@@ -101,11 +90,11 @@ Public Class Form3
         Libretto.Add("Protocollo", getProtocollo())
         Libretto.Add("Anno", getAnno())
         Libretto.Add("Natura", "S")
-        Dim Clausola As String = "IDLibretto=" + "'" & GridLibPregeo1.IDLibretto & "'"
+        Dim Clausola As String = "IDLibretto='" & GridLibPregeo1.IDLibretto & "'"
         dtl.Update("arch2", Libretto, Clausola)
     End Sub
 
-    Private Sub Form3_Load_1(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim cx As String
         cx = Command()
         ' Command() returns the raw argument string, and InStr matches a keyword anywhere in it,
@@ -167,12 +156,8 @@ Public Class Form3
         ' "01012024", that gives "2024", the same as the last four characters getAnno takes.
         Libr.Add("Anno", Mid(st7(1), 5))
         Libr.Add("Natura", "S")
-        Dim Clausola As String = "IDLibretto=" + "'" & IDLibretto & "'"
+        Dim Clausola As String = "IDLibretto='" & IDLibretto & "'"
         dtl.Update("arch2", Libr, Clausola)
-    End Sub
-
-    Private Sub Form3_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-
     End Sub
 
     Private Sub EliminalibrettoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles EliminalibrettoToolStripMenuItem.Click

@@ -7,8 +7,6 @@ Public Class GridLibPregeo : Inherits DataGridView
     Public Sub InitializeComponent()
         Me.AllowUserToAddRows = False
         Me.AllowUserToDeleteRows = False
-
-        Me.AllowUserToDeleteRows = False
         Me.AllowUserToOrderColumns = True
         Me.SelectionMode = DataGridViewSelectionMode.FullRowSelect
 
@@ -35,8 +33,6 @@ Public Class GridLibPregeo : Inherits DataGridView
             ElseIf e.ColumnIndex = Columns("IDLibretto").Index Then
                 ' Hidden when first formatted, yet IDLibretto still reads it.
                 Columns(e.ColumnIndex).Visible = False
-            ElseIf e.ColumnIndex = Columns("IDLibretto").Index Then
-
             End If
         Catch
         End Try

@@ -12,12 +12,12 @@ Public Class DpSqlite
     ''' Every call opens its own connection from this string, and no connection is kept between
     ''' calls.
     ''' </summary>
-    Private dbConnection As String
+    Private dbConnectionString As String
 
     Public Sub New(inputFile As String)
-        dbConnection = String.Format("Data Source={0}", inputFile)
+        dbConnectionString = String.Format("Data Source={0}", inputFile)
     End Sub
-    Public Sub New(connectionOpts As Dictionary(Of [String], [String]))
+    Public Sub New(connectionOpts As Dictionary(Of String, String))
         Dim str As String = ""
         For Each item In connectionOpts
             str += String.Format("{0}={1}; ", item.Key, item.Value)
@@ -26,14 +26,14 @@ Public Class DpSqlite
         ' final semicolon stays. "a=1; b=2; " (10 chars) becomes "a=1; b=2;". An empty dictionary
         ' makes Substring throw.
         str = str.Trim().Substring(0, str.Length - 1)
-        dbConnection = str
+        dbConnectionString = str
 
     End Sub
 
     Public Function GetDataTable(sql As String) As DataTable
 
         Try
-            Dim cn As New SQLiteConnection(dbConnection)
+            Dim cn As New SQLiteConnection(dbConnectionString)
             Dim DatTab As New DataTable
             cn.Open()
             Dim da As New SQLiteDataAdapter(sql, cn)
@@ -47,7 +47,6 @@ Public Class DpSqlite
                 cn.Close()
                 Return Nothing
             End Try
-            Dim cb As New SQLiteCommandBuilder(da)
             cn.Close()
             Return DatTab
 
@@ -63,7 +62,7 @@ Public Class DpSqlite
 
     Private Function ExecuteNonQuery(ByVal sql As String) As Integer
         Dim result As Integer
-        Dim cn As New SQLiteConnection(dbConnection)
+        Dim cn As New SQLiteConnection(dbConnectionString)
         cn.Open()
         Dim cmd As New SQLiteCommand(cn)
         cmd.CommandText = sql
@@ -76,7 +75,7 @@ Public Class DpSqlite
     End Function
 
     Private Function ExecuteScalar(ByVal sql As String) As String
-        Dim cn As New SQLiteConnection(dbConnection)
+        Dim cn As New SQLiteConnection(dbConnectionString)
         cn.Open()
         Dim cmd As New SQLiteCommand(cn)
         cmd.CommandText = sql
@@ -97,14 +96,14 @@ Public Class DpSqlite
 
     'Pubblica
     Public Function Update(tableName As String, data As Dictionary(Of String, String), where As String) As Boolean
-        Dim cn As New SQLiteConnection(dbConnection)
+        Dim cn As New SQLiteConnection(dbConnectionString)
         Dim vals As String = ""
         Dim returnCode As Boolean = True
         ' With an empty dictionary the SET list stays empty, the statement fails inside the Try,
         ' and the function returns False.
         If data.Count() >= 1 Then
             For Each item In data
-                vals += String.Format(" {0} = {1},", item.Key.ToString(), "@" & item.Key.ToString())
+                vals += String.Format(" {0} = {1},", item.Key, "@" & item.Key)
             Next
             vals = vals.Substring(0, vals.Length - 1)
         End If
@@ -120,7 +119,7 @@ Public Class DpSqlite
             For Each item In data
                 ' Only values go in as parameters. Table and column names are spliced into the
                 ' text, so each key must be a plain column name.
-                cmd.Parameters.AddWithValue("@" & item.Key.ToString(), item.Value)
+                cmd.Parameters.AddWithValue("@" & item.Key, item.Value)
             Next
             cmd.ExecuteNonQuery()
         Catch ex As Exception
@@ -147,13 +146,13 @@ Public Class DpSqlite
     End Function
 
     Public Function Insert(tableName As String, data As Dictionary(Of String, String)) As Boolean
-        Dim cn As New SQLiteConnection(dbConnection)
+        Dim cn As New SQLiteConnection(dbConnectionString)
         Dim columns As String = ""
         Dim values As String = ""
         Dim returnCode As Boolean = True
         For Each item In data
-            columns += String.Format(" {0},", item.Key.ToString())
-            values += String.Format(" {0},", "@" & item.Key.ToString())
+            columns += String.Format(" {0},", item.Key)
+            values += String.Format(" {0},", "@" & item.Key)
         Next
         ' An empty dictionary makes Substring throw here, before the Try, so the caller gets an
         ' exception rather than False.
@@ -163,7 +162,7 @@ Public Class DpSqlite
         Try
             Dim cmd As New SQLiteCommand(String.Format("insert into {0}({1}) values({2});", tableName, columns, values), cn)
             For Each item In data
-                cmd.Parameters.AddWithValue("@" & item.Key.ToString(), item.Value)
+                cmd.Parameters.AddWithValue("@" & item.Key, item.Value)
             Next
             cmd.ExecuteNonQuery()
         Catch ex As Exception
@@ -277,7 +276,7 @@ Public Class DpSqlite
             Return dtmp2
 
         Catch ex As Exception
-            Debug.Print("Errore nella routine GetListLibretti")
+            Debug.Print("Errore nella routine Elenco_Libretti_TXT")
 
         End Try
         Return Nothing
@@ -317,7 +316,7 @@ Public Class DpSqlite
             Return dtmp2
 
         Catch ex As Exception
-            Debug.Print("Errore nella routine GetListLibretti")
+            Debug.Print("Errore nella routine ESPORTA_TUTTO")
 
         End Try
         Return Nothing
@@ -369,7 +368,7 @@ Public Class DpSqlite
             Return ln(4).ToString()
 
         Catch ex As Exception
-            Debug.Print(" Errroe nella routine getComune" + ex.Message)
+            Debug.Print(" Errore nella routine GetFoglio" + ex.Message)
 
         End Try
         Return Nothing
@@ -454,11 +453,9 @@ Public Class DpSqlite
     End Function
 
     Public Function CopiaLibretto(Libretto As String, Optional Natura As String = "S") As Boolean
-        Dim result As Boolean
         copyTable("arch2", "tmp")
         Dim where As String = "WHERE Anno=" + NumeroSql(getAnno(Libretto)) + " AND Protocollo=" + NumeroSql(getProtocollo(Libretto)) + " AND Natura='" + Replace(UCase(Natura), "'", "''") + "'"
-        result = CopyDataFromTable("arch2", "tmp", where)
-        Return result
+        Return CopyDataFromTable("arch2", "tmp", where)
 
     End Function
     Public Function updateLibretto(Libretto As String, Optional TieniProposta As Boolean = False, Optional Natura As String = "S") As Boolean
@@ -489,7 +486,7 @@ Public Class DpSqlite
     Private Sub WriteAndSave(Anno As String, Protocollo As String, Natura As String)
         Try
             Dim StartInfo As New ProcessStartInfo
-            Dim proc As New Process
+            Dim proc As Process
             Dim exepath As String = "C:\PREGEO\EXE\Elab.exe"
             With StartInfo
                 .UseShellExecute = True
@@ -517,8 +514,7 @@ Public Class DpSqlite
         Dim rg() As String = Libretto.Split(Chr(13))
         Dim rg0() As String = rg(0).Split("|")
         ' Anno is the last four characters of the second field on the first line.
-        Dim anno As String = rg0(1).Substring(rg0(1).Length - 4, 4)
-        Return anno
+        Return rg0(1).Substring(rg0(1).Length - 4, 4)
 
     End Function
 
@@ -536,16 +532,14 @@ Public Class DpSqlite
     Private Function getProtocollo(Libretto As String) As String
         Dim rg() As String = Libretto.Split(Chr(13))
         Dim rg0() As String = rg(0).Split("|")
-        Dim prot As String = rg0(2)
-        Return prot
+        Return rg0(2)
 
     End Function
 
     Private Function getNatura(Libretto As String) As String
         Dim rg() As String = Libretto.Split(Chr(13))
         Dim rg0() As String = rg(0).Split("|")
-        Dim prot As String = rg0(6)
-        Return prot
+        Return rg0(6)
 
     End Function
 
@@ -566,8 +560,7 @@ Public Class DpSqlite
     End Function
 
     Public Function SalvaElaboraProposta() As Boolean
-        Dim result As Boolean
-        Return result
+        Return False
     End Function
 
     ' Nuova versione database
@@ -588,7 +581,7 @@ Public Class DpSqlite
     Public Function updateLibretto(dtm As DataTable, Id As Integer) As Boolean
 
         Try
-            Dim cn As New SQLiteConnection(dbConnection)
+            Dim cn As New SQLiteConnection(dbConnectionString)
             cn.Open()
             Dim da As New SQLiteDataAdapter("SELECT * FROM arch2 WHERE IDLibretto='" & Id.ToString() & "'", cn)
             Dim cb As New SQLiteCommandBuilder(da)
