@@ -14,8 +14,7 @@ Public Class PlanimetriePDF
             ' UCase makes the extension check case-insensitive, and the names are listed in upper
             ' case.
             If IO.Path.GetExtension(UCase(FileNelloStorico)) = ".PDF" Then
-                Dim MyVar As String = UCase(FileNelloStorico)
-                ListBox1.Items.Add(IO.Path.GetFileName(MyVar))
+                ListBox1.Items.Add(IO.Path.GetFileName(UCase(FileNelloStorico)))
             End If
         Next
         ' When Logato is 10, every ToolStrip is disabled and only the lists stay usable.
@@ -40,8 +39,8 @@ Public Class PlanimetriePDF
         If Dir(FileLocale) <> "" Then Kill(FileLocale)
 
         ' Creare un Process per eseguire pdftotext.exe
-        Dim processInfo As New Process()
-        With processInfo
+        Dim Conversione As New Process()
+        With Conversione
             .StartInfo.FileName = pdftotextPath
             .StartInfo.Arguments = $"""{FileRemoto}"""
             .StartInfo.UseShellExecute = False
@@ -50,25 +49,25 @@ Public Class PlanimetriePDF
         End With
 
         ' Avviare il processo e attendere il completamento
-        processInfo.Start()
-        processInfo.WaitForExit()
+        Conversione.Start()
+        Conversione.WaitForExit()
 
         ' Chiudere il processo
-        processInfo.Close()
+        Conversione.Close()
         ' A PDF that the converter can't read, such as a protected one, leaves no text and so empty
         ' lists.
         Dim Testo As String = ""
         If Dir(FileLocale) <> "" Then Testo = My.Computer.FileSystem.ReadAllText(FileLocale)
         ' A single pass only halves runs of blank lines, so three CRLFs become two.
         Testo = Replace(Testo, vbCrLf & vbCrLf, vbCrLf)
-        Dim MioVet = Split(Testo, vbCrLf)
-        Dim Donna
+        Dim Righe = Split(Testo, vbCrLf)
+        Dim Parti
         ListBox2.Items.Clear()
         ' The piece after the last CRLF is not added.
-        For i = 0 To UBound(MioVet) - 1
+        For i = 0 To UBound(Righe) - 1
             ' Fields joined by dashes become separate list items.
-            Donna = Split(MioVet(i), "-")
-            ListBox2.Items.AddRange(Donna)
+            Parti = Split(Righe(i), "-")
+            ListBox2.Items.AddRange(Parti)
         Next i
         ListBox3.Items.Clear()
         For i = 0 To ListBox2.Items.Count - 1
@@ -78,10 +77,9 @@ Public Class PlanimetriePDF
             End If
             If InStr(ListBox2.Items(i), "Particella") > 0 Then ListBox3.Items.Add(ListBox2.Items(i))
             If InStr(ListBox2.Items(i), "Subalterno") > 0 Then
-                Dim lapo As String = ListBox2.Items(i)
                 ' Keeps only the text before the first "> ".
-                Donna = Split(lapo, "> ")
-                ListBox3.Items.Add(Donna(0))
+                Parti = Split(ListBox2.Items(i), "> ")
+                ListBox3.Items.Add(Parti(0))
 
             End If
             ' InStr is 1-based, so this keeps only lines that begin with the label.
@@ -100,10 +98,6 @@ Public Class PlanimetriePDF
         ScattaUnaFoto()
     End Sub
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs)
-
-    End Sub
-
     Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles ToolStripButton2.Click
         ' With no plan chosen in the list there is nothing to act on.
         If ListBox1.SelectedIndex < 0 Then Exit Sub
@@ -111,7 +105,7 @@ Public Class PlanimetriePDF
         Process.Start(FileRemoto)
     End Sub
 
-    Private Sub ToolStripButton3_Click_1(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
+    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles ToolStripButton3.Click
         If ListBox1.SelectedIndex < 0 Then Exit Sub
         ' All target folders are emptied so the converter sees only the copied plan.
         If Dir("c:\docs\*.*") <> "" Then Kill("c:\docs\*.*")
@@ -138,11 +132,11 @@ Public Class PlanimetriePDF
         System.Threading.Thread.Sleep(Ritardo * 1000)
         SendKeys.SendWait("^c")
         System.Threading.Thread.Sleep(Ritardo * 1000)
-        Dim MioVet
+        Dim Righe
         Dim MioTesto As String = My.Computer.Clipboard.GetText()
-        MioVet = Split(MioTesto, vbCrLf)
+        Righe = Split(MioTesto, vbCrLf)
         ListBox2.Items.Clear()
-        ListBox2.Items.AddRange(MioVet)
+        ListBox2.Items.AddRange(Righe)
         ChiudiVisualizzatorePdf(FileRemoto)
     End Sub
 
@@ -150,11 +144,11 @@ Public Class PlanimetriePDF
         If ListBox1.SelectedIndex < 0 Then Exit Sub
 
         Dim IndicePunto As Integer
-        Dim RC1 As String
-        Dim RC2 As String
-        Dim RC3 As String
-        Dim RC4 As String
-        Dim NomeFileEmp As String
+        Dim PrimoPunto As String
+        Dim Punto As String
+        Dim Emp As String
+        Dim Linee As String
+        Dim PuntoIniziale As String
         FileRemoto = CartellaOK_Geo & "\ARCHIVI\PlanimetriePDF\" & ListBox1.Items(ListBox1.SelectedIndex)
         If Not System.IO.File.Exists(FileRemoto) Then
             Console.WriteLine("File non trovato.")
@@ -172,7 +166,6 @@ Public Class PlanimetriePDF
                 ' Pattern per individuare gli stream zlibbed
                 Dim streamPattern As String = "stream\r?\n(.*?)\r?\nendstream"
                 Dim streamMatches As MatchCollection = Regex.Matches(pdfContent, streamPattern, RegexOptions.Singleline)
-                Dim Conta As Integer = 0
                 For Each streamMatch As Match In streamMatches
                     Dim startPos As Integer = streamMatch.Groups(1).Index
                     Dim length As Integer = streamMatch.Groups(1).Length
@@ -190,7 +183,6 @@ Public Class PlanimetriePDF
                         Dim lineRegex As New Regex(pattern)
                         Dim matches As MatchCollection = lineRegex.Matches(decompressedText)
                         For Each mat As Match In matches
-                            Conta += 1
                             Dim x1 As String = mat.Groups(1).Value
                             Dim y1 As String = mat.Groups(2).Value
                             Dim x2 As String = mat.Groups(3).Value
@@ -199,30 +191,30 @@ Public Class PlanimetriePDF
                             ' Each segment writes two numbered 8 points (y before x) and one 7
                             ' line joining them. For example, the first segment gets points 1 and
                             ' 2 and "7|2|1|2|NC|", and the second gets 3 and 4.
-                            If IndicePunto = 1 Then RC1 = "|" & y1 & "|" & x1 & "|"
-                            RC2 = "|" & y1 & "|" & x1 & "|"
+                            If IndicePunto = 1 Then PrimoPunto = "|" & y1 & "|" & x1 & "|"
+                            Punto = "|" & y1 & "|" & x1 & "|"
                             ' A "-" separator goes in before any later segment that starts at the
                             ' same coordinates as the very first point.
-                            If IndicePunto > 1 And RC1 = RC2 Then RC3 &= "-" & vbCrLf
-                            RC3 &= "8|" & IndicePunto.ToString & "|" & y1 & "|" & x1 & "|" & vbCrLf
-                            NomeFileEmp = IndicePunto.ToString
+                            If IndicePunto > 1 And PrimoPunto = Punto Then Emp &= "-" & vbCrLf
+                            Emp &= "8|" & IndicePunto.ToString & "|" & y1 & "|" & x1 & "|" & vbCrLf
+                            PuntoIniziale = IndicePunto.ToString
                             IndicePunto += 1
-                            RC3 &= "8|" & IndicePunto.ToString & "|" & y2 & "|" & x2 & "|" & vbCrLf
-                            ' RC2 is reused here to hold the end point number for the line record.
-                            RC2 = IndicePunto.ToString
-                            RC4 &= "7|2|" & NomeFileEmp & "|" & RC2 & "|NC|" & vbCrLf
+                            Emp &= "8|" & IndicePunto.ToString & "|" & y2 & "|" & x2 & "|" & vbCrLf
+                            ' Punto is reused here to hold the end point number for the line record.
+                            Punto = IndicePunto.ToString
+                            Linee &= "7|2|" & PuntoIniziale & "|" & Punto & "|NC|" & vbCrLf
                         Next
 
                     End If
                 Next
                 ' Header record 0 comes first, then all points, then all lines, then the closing
                 ' record 6.
-                RC3 = "0|AUTOALLESTITO|0|0|0|0|0|0|0|" & vbCrLf & RC3 & RC4 & "6|INQUADRAMENTO|0|0|1|0|0|0|" & vbCrLf
+                Emp = "0|AUTOALLESTITO|0|0|0|0|0|0|0|" & vbCrLf & Emp & Linee & "6|INQUADRAMENTO|0|0|1|0|0|0|" & vbCrLf
             Catch ex As Exception
             End Try
             ' Written beside the PDF with the EMP extension, overwriting any earlier file.
-            My.Computer.FileSystem.WriteAllText(System.IO.Path.ChangeExtension(FileRemoto, "EMP"), RC3, False, System.Text.Encoding.ASCII)
-            MsgBox(RC3)
+            My.Computer.FileSystem.WriteAllText(System.IO.Path.ChangeExtension(FileRemoto, "EMP"), Emp, False, System.Text.Encoding.ASCII)
+            MsgBox(Emp)
         End If
     End Sub
     Public Function DecomprimiZlib(ByVal bytesCompresi As Byte()) As String
@@ -244,9 +236,4 @@ Public Class PlanimetriePDF
             Return Nothing ' Se qualcosa va storto, scarta lo stream
         End Try
     End Function
-    Private Sub ToolStripButton7_Click(sender As Object, e As EventArgs)
-    End Sub
-
-    Private Sub ToolStripButton8_Click(sender As Object, e As EventArgs)
-    End Sub
 End Class
